@@ -408,7 +408,7 @@ Public Class Form1
                             status = status And Not &H80 ' $$$ clear sensor_changed_flow2 status $$$
                             status = status Or ((rxbuffer(i) And &H8) << 4) '
                             If (enables And &H20) Then
-                                If enables And &H80 Then
+                                If status And &H80 Then
                                     f2string = "----"
                                     total2string = "----"
                                 Else
@@ -711,11 +711,11 @@ Public Class Form1
                             year = (date_word >> 11)
                             Select Case CbbDateFormat.SelectedIndex
                                 Case 0
-                                    date_string = Format(month, "00") & "/" & Format(year, "00") & "/" & Format(day, "00")
+                                    date_string = Format(month, "00") & "/" & Format(day, "00") & "/" & Format(year, "00")
                                 Case 1
-                                    date_string = Format(year, "00") & "/" & Format(month, "00") & "/" & Format(day, "00")
-                                Case 2
                                     date_string = Format(day, "00") & "/" & Format(month, "00") & "/" & Format(year, "00")
+                                Case 2
+                                    date_string = Format(year, "00") & "/" & Format(month, "00") & "/" & Format(day, "00")
                             End Select
                             line = date_string
                             line = line & "," & Format(num_hours, "00") & ":" & Format(num_minutes, "00") & ":" & Format(num_seconds, "00")
