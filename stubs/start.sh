@@ -6,7 +6,7 @@ set -e
 cd "$(dirname "$0")/.."
 records=$(realpath "${1:-stubs/Logger/sample.txt}")
 bash build.sh
-rm -f /dev/ttyUSB0 /tmp/logger-tty
+rm -f /tmp/logger-tty
 socat pty,raw,echo=0,link=/dev/ttyUSB0 pty,raw,echo=0,link=/tmp/logger-tty &
 line=$!
 trap 'kill $line $logger 2>/dev/null' EXIT

@@ -21,7 +21,6 @@ Friend NotInheritable Class Bench
 
     Public Sub New(Optional records As String() = Nothing, Optional loggerOptions As String = "")
         IO.Directory.CreateDirectory(Folder)
-        IO.File.Delete(Port)
         line = Process.Start("socat", $"pty,raw,echo=0,link={Port} pty,raw,echo=0,link={LoggerEnd}")
         Pump(Function() IO.File.Exists(Port) AndAlso IO.File.Exists(LoggerEnd))
         If records IsNot Nothing Then
@@ -115,13 +114,10 @@ Friend NotInheritable Class Bench
         Answerer.Stop()
         If Not Form.IsDisposed Then Form.Close()
         Pump(Function() Not Form.SerialPort1.IsOpen, 5)
-        For Each p In {logger, line}
-            If p IsNot Nothing AndAlso Not p.HasExited Then
-                p.Kill()
-                p.WaitForExit()
-            End If
-        Next
-        IO.File.Delete(Port)
+        If logger IsNot Nothing AndAlso Not logger.HasExited Then logger.Kill()
+        ' SIGTERM, so that socat removes its links.
+        Process.Start("kill", line.Id.ToString()).WaitForExit()
+        line.WaitForExit()
         IO.File.Delete(Folder & ".txt")
         IO.Directory.Delete(Folder, True)
     End Sub
