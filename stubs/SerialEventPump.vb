@@ -17,7 +17,7 @@ Partial Class Form1
                             Continue Do
                         End If
                     Catch ex As Exception
-                        ' The port was closed between the test and the call; wait for it to open.
+                        ' The port was closed between the check and the call; wait for it to open.
                     End Try
                     Threading.Thread.Sleep(5)
                 Loop

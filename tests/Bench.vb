@@ -90,7 +90,7 @@ Friend NotInheritable Class Bench
         Return Rows()
     End Function
 
-    Public Function Rows() As String()
+    Private Function Rows() As String()
         Return IO.File.ReadAllText(IO.Directory.GetFiles(Folder, "*.csv").Single()).Split({vbCr}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
