@@ -287,27 +287,31 @@ Public Class Form1
                 ' Both the block number complement (byte 1 must equal Not byte 2) and the CRC must
                 ' match. Otherwise the packet is dropped and a NAK is sent.
                 If rxbuffer(1) = Not rxbuffer(2) And crc = Calc_Checksum() Then
-                    packet_number += 1
-                    ' Five framing bytes (three header, two CRC) are not data. For example, 133 -
-                    ' 5 = 128 and 1029 - 5 = 1024.
-                    bytes_received += (rxcount - 5)
-                    LblBytes.Text = bytes_received
-                    LblPacketNo.Text = packet_number
-                    LblPkt.Text = packet_number
+                    ' A block numbered as the last good one is the logger's resend after a lost ACK:
+                    ' it is acknowledged again below, but not counted or decoded a second time.
+                    If packet_number = 0 Or rxbuffer(1) <> (packet_number And &HFF) Then
+                        packet_number += 1
+                        ' Five framing bytes (three header, two CRC) are not data. For example, 133 -
+                        ' 5 = 128 and 1029 - 5 = 1024.
+                        bytes_received += (rxcount - 5)
+                        LblBytes.Text = bytes_received
+                        LblPacketNo.Text = packet_number
+                        LblPkt.Text = packet_number
 
-                    Process_packet()
+                        Process_packet()
 
-                    ' Progress is in tenths of a percent, matching the bar's Maximum of 1000. For
-                    ' example, 512 of 2048 bytes gives 250. If no header has set
-                    ' current_flash_address, the Single division by zero gives infinity, which the
-                    ' clamp turns into 1000.
-                    percent_complete = bytes_received
-                    percent_complete /= current_flash_address
-                    percent_complete *= 1000
-                    If (percent_complete > 1000) Then
-                        percent_complete = 1000
+                        ' Progress is in tenths of a percent, matching the bar's Maximum of 1000. For
+                        ' example, 512 of 2048 bytes gives 250. If no header has set
+                        ' current_flash_address, the Single division by zero gives infinity, which the
+                        ' clamp turns into 1000.
+                        percent_complete = bytes_received
+                        percent_complete /= current_flash_address
+                        percent_complete *= 1000
+                        If (percent_complete > 1000) Then
+                            percent_complete = 1000
+                        End If
+                        PgbBytesReceived.Value = percent_complete
                     End If
-                    PgbBytesReceived.Value = percent_complete
                     rxcount = 0
                     TmrMsec.Interval = 2000
                     ' While stopping, no ACK is sent, so the next timer tick sends CAN instead.
