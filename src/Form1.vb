@@ -209,13 +209,13 @@ Public Class Form1
                 rxcount = 0
                 SerialPort1.DiscardInBuffer()
             Else
-                ' Reads at offset rxcount. MySub clears rxcount once it reaches or passes a full
-                ' packet, so the offset stays at most 1028. 1028 + 1500 fits in the 4097-byte
-                ' buffer.
+                ' Reads at offset rxcount. HandleReceivedBytes clears rxcount once it reaches or
+                ' passes a full packet, so the offset stays at most 1028. 1028 + 1500 fits in the
+                ' 4097-byte buffer.
                 rxcount += SerialPort1.Read(rxbuffer, rxcount, 1500)
-                ' Invoke blocks until MySub has run on the UI thread. MySub therefore always sees
-                ' rxcount after this read, and the next read sees any reset it made.
-                Label2.Invoke(New myDelegate(AddressOf MySub))
+                ' Invoke blocks until HandleReceivedBytes has run on the UI thread. It therefore
+                ' always sees rxcount after this read, and the next read sees any reset it made.
+                Label2.Invoke(New myDelegate(AddressOf HandleReceivedBytes))
             End If
         Catch ex As Exception
             MsgBox("Data receive event error. " & ex.Message)
@@ -257,7 +257,7 @@ Public Class Form1
     ''' Runs on the UI thread after each serial read. It acts only when the buffer holds exactly one
     ''' full packet or a single control byte.
     ''' </summary>
-    Public Sub MySub()
+    Public Sub HandleReceivedBytes()
         Dim crc As UInt16
         Dim percent_complete As Single
         Try
@@ -790,7 +790,7 @@ Public Class Form1
         punits = eflashbits2 And &H4
         eflashov = eflashbits2 And &H20
         flow_units = rxbuffer(i + 3)
-        ' This address is also the denominator for the progress bar in MySub.
+        ' This address is also the denominator for the progress bar in HandleReceivedBytes.
         current_flash_address = rxbuffer(i + 5)
         current_flash_address = current_flash_address << 8
         current_flash_address += rxbuffer(i + 6)
@@ -928,7 +928,7 @@ Public Class Form1
     ''' Handles every timeout: cancel first, then the opening 'C'/'c' request, then resending the
     ''' last ACK or NAK.
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmrMsec.Tick
+    Private Sub TmrMsec_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmrMsec.Tick
         ' Two ticks are used so CAN is sent before the file is closed.
         If cancel Then
             If Not sent_CAN Then
