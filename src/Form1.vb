@@ -163,7 +163,7 @@ Public Class Form1
             Try
                 With SerialPort1
                     .PortName = CbbCOMPorts.Text
-                    .BaudRate = baud_rate(CbbBaudRate.SelectedIndex)
+                    .BaudRate = baud
                     .Parity = Parity.None
                     .DataBits = 8
                     .StopBits = StopBits.One
@@ -767,14 +767,13 @@ Public Class Form1
     ''' metre. Litres pass through unchanged.
     ''' </summary>
     Private Function ConvertFlow(ByVal flow As Single) As Single
-        Dim tempF As Single = flow
         If rdoGallons.Checked Then
-            tempF /= 3.785411784
+            flow /= 3.785411784
         End If
         If Me.rdoM3.Checked Then
-            tempF /= 1000
+            flow /= 1000
         End If
-        Return tempF
+        Return flow
     End Function
 
     ''' <summary>
