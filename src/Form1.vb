@@ -269,7 +269,6 @@ Public Class Form1
             End If
             If rxcount = xmodem_size Then   'complete xmodem packet received
                 TmrMsec.Stop()
-                sent_ack = Not sent_nak
                 ' Only the first good packet after the 'C'/'c' request restarts the packet count
                 ' and the elapsed-time clock.
                 If sent_C Then
@@ -315,9 +314,7 @@ Public Class Form1
                     rxcount = 0
                     TmrMsec.Interval = 2000
                     ' While stopping, no ACK is sent, so the next timer tick sends CAN instead.
-                    If (cancel = True) Then
-                        sent_ack = Not sent_nak
-                    Else
+                    If Not cancel Then
                         Threading.Thread.Sleep(2)
                         sent_nak = False
                         retries = 16 '$$$$$ temp increase number of retries
@@ -330,9 +327,7 @@ Public Class Form1
                 Else
                     rxcount = 0
                     TmrMsec.Interval = 2000
-                    If (cancel = True) Then
-                        sent_ack = Not sent_nak
-                    Else
+                    If Not cancel Then
                         Threading.Thread.Sleep(2)
                         sent_nak = True
                         sent_ack = False
@@ -358,7 +353,6 @@ Public Class Form1
                     sent_ack = True
                     SerialPort1.Write(Chr(6))
                 ElseIf rxbuffer(0) = 23 Then
-                    sent_ack = Not sent_nak
                     TmrMsec.Stop()
                     SerialPort1.Write(Chr(6))
                     TmrSeconds.Stop()
@@ -847,7 +841,6 @@ Public Class Form1
             LblACK.Text = "0"
             LblNakCount.Text = "0"
             LblPkt.Text = "0"
-            ack_count = Not (nak_count = cancel)
             last_enables = 0
             Try
                 results = FolderBrowserDialog1.ShowDialog
@@ -904,7 +897,6 @@ Public Class Form1
     ''' Resets counters and the display and closes the CSV file. It does not close the port.
     ''' </summary>
     Public Sub StopCapture()
-        sent_ack = Not ((sent_nak = started) = cancel)
         TmrSeconds.Stop()
         BtnStartCapture.Text = "Start Data Capture"
         If fileopen Then
