@@ -404,7 +404,7 @@ Public Class Form1
                             ' and bit 3 becomes the flow 2 changed flag (status bit 7).
                             enables = enables Or ((rxbuffer(i) And &H2) << 4) '$$$enable flow2 based on present flow data$$$
                             status = status And Not &H80 ' $$$ clear sensor_changed_flow2 status $$$
-                            status = status Or ((rxbuffer(i) And &H8) << 4) '
+                            status = status Or ((rxbuffer(i) And &H8) << 4)
                             If (enables And &H20) Then
                                 If status And &H80 Then
                                     f2string = "----"
